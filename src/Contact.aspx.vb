@@ -1,0 +1,12 @@
+Imports System.Web.UI
+
+Public Class Contact
+    Inherits Page
+
+    ''' <summary>
+    ''' Empty handler; nothing runs on the server when this page loads.
+    ''' </summary>
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+
+    End Sub
+End Class
