@@ -1,0 +1,56 @@
+<Collection("site")>
+Public Class UploadTests
+    Private ReadOnly _site As SiteFixture
+
+    Public Sub New(ByVal site As SiteFixture)
+        _site = site
+    End Sub
+
+    <Theory, InlineData(True), InlineData(False)>
+    Public Sub UploadStoresTheCarAndItsPicture(ByVal withPicture As Boolean)
+        Const Token As String = "33333333333333333333333333333333"
+        Dim typed As String() = {"Make " & Guid.NewGuid().ToString(), "Escort", "1972", "1.3", "FR", "UK", "57", "A rally winner."}
+        Dim names As String() = {"carmake", "model", "age", "engine", "layout", "origin", "bhp", "description"}
+        Dim picture As Byte() = {&HFF, &HD8, &HFF, 1, 2, 3}
+        Dim form As New MultipartFormDataContent()
+        For Each field In SiteFixture.HiddenFields(_site.Html("carupload", Token))
+            form.Add(New StringContent(field.Value), field.Key)
+        Next
+        For i = 0 To names.Length - 1
+            form.Add(New StringContent(typed(i)), "ctl00$MainContent$tb_" & names(i))
+        Next
+        If withPicture Then form.Add(New ByteArrayContent(picture), "ctl00$MainContent$f_Picture", "car.jpg")
+        form.Add(New StringContent("Upload"), "ctl00$MainContent$Button1")
+
+        Dim response = _site.Send("carupload", Token, form)
+
+        Dim row As New List(Of String)
+        Using database As New SqliteConnection("Data Source=" & Path.Combine(SiteFixture.Root, "src", "App_Data", "CarData.accdb"))
+            database.Open()
+            Dim command As New SqliteCommand("SELECT * FROM carclub WHERE [Car Make] = @make", database)
+            command.Parameters.AddWithValue("@make", typed(0))
+            Using reader = command.ExecuteReader()
+                While reader.Read()
+                    row.AddRange(Enumerable.Range(0, reader.FieldCount).Select(Function(c) reader.GetString(c)))
+                End While
+            End Using
+            command.CommandText = "DELETE FROM carclub WHERE [Car Make] = @make"
+            command.ExecuteNonQuery()
+        End Using
+        Assert.Equal(HttpStatusCode.Found, response.StatusCode)
+        Assert.Equal("/confirmation.aspx", response.Headers.Location.OriginalString)
+        Assert.Equal(typed, row.Take(8))
+        Assert.Matches("^Pictures/[0-9a-f-]{36}\.jpg$", row(8))
+        Dim saved = Path.Combine(SiteFixture.Root, "src", row(8))
+        Assert.Equal(withPicture, File.Exists(saved))
+        If withPicture Then
+            Assert.Equal(picture, File.ReadAllBytes(saved))
+            File.Delete(saved)
+        End If
+    End Sub
+
+    <Fact>
+    Public Sub ConfirmationPageLinksBackToTheForm()
+        Assert.Matches("<a id=""ctl00_MainContent_HyperLink1"" href=""carupload"">", _site.Html("confirmation"))
+    End Sub
+End Class
