@@ -60,8 +60,3 @@ Public Class SiteFixture
         _site.WaitForExit()
     End Sub
 End Class
-
-<CollectionDefinition("site")>
-Public Class SiteCollection
-    Implements ICollectionFixture(Of SiteFixture)
-End Class
