@@ -42,8 +42,8 @@ Public Class SiteFixture
         Return _client.SendAsync(request).Result
     End Function
 
-    Public Function Html(ByVal url As String, Optional ByVal token As String = Nothing, Optional ByVal content As HttpContent = Nothing) As String
-        Return Send(url, token, content).Content.ReadAsStringAsync().Result
+    Public Function Html(ByVal url As String, Optional ByVal token As String = Nothing) As String
+        Return Send(url, token).Content.ReadAsStringAsync().Result
     End Function
 
     ''' <summary>
