@@ -22,24 +22,25 @@ Public Class carupload
 
         End If
 
-        Dim myconnection As New OleDbConnection(ConfigurationManager.ConnectionStrings("CarDataString").ConnectionString)
-        Dim mysql As String
-        ' OLE DB binds parameters by position, not by name, so the AddWithValue calls must keep
-        ' the column order.
-        mysql = "Insert into carclub([Car Make], [Model], [Age], [Engine Size], [Layout], [Origin], [BHP], [Description], [Image]) Values (@f1,@f2,@f3,@f4,@f5,@f6,@f7,@f8,@f9)"
-        Dim mycommand As New OleDbCommand(mysql, myconnection)
-        mycommand.CommandType = CommandType.Text
-        mycommand.Parameters.AddWithValue("@f1", tb_carmake.Text)
-        mycommand.Parameters.AddWithValue("@f2", tb_model.Text)
-        mycommand.Parameters.AddWithValue("@f3", tb_age.Text)
-        mycommand.Parameters.AddWithValue("@f4", tb_engine.Text)
-        mycommand.Parameters.AddWithValue("@f5", tb_layout.Text)
-        mycommand.Parameters.AddWithValue("@f6", tb_origin.Text)
-        mycommand.Parameters.AddWithValue("@f7", tb_bhp.Text)
-        mycommand.Parameters.AddWithValue("@f8", tb_description.Text)
-        mycommand.Parameters.AddWithValue("@f9", "Pictures/" & id)
-        myconnection.Open()
-        mycommand.ExecuteNonQuery()
+        Using myconnection As New OleDbConnection(ConfigurationManager.ConnectionStrings("CarDataString").ConnectionString)
+            Dim mysql As String
+            ' OLE DB binds parameters by position, not by name, so the AddWithValue calls must keep
+            ' the column order.
+            mysql = "Insert into carclub([Car Make], [Model], [Age], [Engine Size], [Layout], [Origin], [BHP], [Description], [Image]) Values (@f1,@f2,@f3,@f4,@f5,@f6,@f7,@f8,@f9)"
+            Dim mycommand As New OleDbCommand(mysql, myconnection)
+            mycommand.CommandType = CommandType.Text
+            mycommand.Parameters.AddWithValue("@f1", tb_carmake.Text)
+            mycommand.Parameters.AddWithValue("@f2", tb_model.Text)
+            mycommand.Parameters.AddWithValue("@f3", tb_age.Text)
+            mycommand.Parameters.AddWithValue("@f4", tb_engine.Text)
+            mycommand.Parameters.AddWithValue("@f5", tb_layout.Text)
+            mycommand.Parameters.AddWithValue("@f6", tb_origin.Text)
+            mycommand.Parameters.AddWithValue("@f7", tb_bhp.Text)
+            mycommand.Parameters.AddWithValue("@f8", tb_description.Text)
+            mycommand.Parameters.AddWithValue("@f9", If(f_Picture.HasFile, "Pictures/" & id, DBNull.Value))
+            myconnection.Open()
+            mycommand.ExecuteNonQuery()
+        End Using
 
         ' The redirect means refreshing the confirmation page repeats a GET, not this insert.
         Response.Redirect("confirmation.aspx")

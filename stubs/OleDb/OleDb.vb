@@ -7,7 +7,10 @@
 ''' the same name beside it when the file does not exist yet.
 ''' </summary>
 Public Class OleDbConnection
+    Implements IDisposable
+
     Friend ReadOnly Connection As SqliteConnection
+    Friend ReadOnly Commands As New List(Of SqliteCommand)
     Private ReadOnly _file As String
 
     Public Sub New(ByVal connectionString As String)
@@ -29,6 +32,17 @@ Public Class OleDbConnection
             End Using
         End If
     End Sub
+
+    ''' <summary>
+    ''' Ends the commands made on the connection, as OLE DB does, since SQLite keeps the file
+    ''' open while any of them is left.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each command As SqliteCommand In Commands
+            command.Dispose()
+        Next
+        Connection.Dispose()
+    End Sub
 End Class
 
 Public Class OleDbCommand
@@ -36,6 +50,7 @@ Public Class OleDbCommand
 
     Public Sub New(ByVal sql As String, ByVal connection As OleDbConnection)
         _command = New SqliteCommand(sql, connection.Connection)
+        connection.Commands.Add(_command)
     End Sub
 
     Public Property CommandType As CommandType

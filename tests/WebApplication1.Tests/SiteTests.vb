@@ -62,25 +62,30 @@ Public Class SiteTests
         Dim row As New List(Of String)
         Using database As New SqliteConnection("Data Source=" & Path.Combine(SiteFixture.Root, "src", "App_Data", "CarData.accdb"))
             database.Open()
-            Dim command As New SqliteCommand("SELECT * FROM carclub WHERE [Car Make] = @make", database)
-            command.Parameters.AddWithValue("@make", typed(0))
-            Using reader = command.ExecuteReader()
-                While reader.Read()
-                    row.AddRange(Enumerable.Range(0, reader.FieldCount).Select(Function(c) reader.GetString(c)))
-                End While
+            Using command As New SqliteCommand("SELECT * FROM carclub WHERE [Car Make] = @make", database)
+                command.Parameters.AddWithValue("@make", typed(0))
+                Using reader = command.ExecuteReader()
+                    While reader.Read()
+                        row.AddRange(Enumerable.Range(0, reader.FieldCount).Select(Function(c) TryCast(reader.GetValue(c), String)))
+                    End While
+                End Using
+                command.CommandText = "DELETE FROM carclub WHERE [Car Make] = @make"
+                command.ExecuteNonQuery()
             End Using
-            command.CommandText = "DELETE FROM carclub WHERE [Car Make] = @make"
-            command.ExecuteNonQuery()
         End Using
+        ' The site must have closed its connection: no process still holds the database open.
+        Dim holders = Process.Start(New ProcessStartInfo("bash", "-c ""find /proc/[0-9]*/fd -lname '*/CarData.accdb' 2>/dev/null""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.Equal("", holders.StandardOutput.ReadToEnd())
         Assert.Equal(HttpStatusCode.Found, response.StatusCode)
         Assert.Equal("/confirmation.aspx", response.Headers.Location.OriginalString)
         Assert.Equal(typed, row.Take(8))
-        Assert.Matches("^Pictures/[0-9a-f-]{36}\.jpg$", row(8))
-        Dim saved = Path.Combine(SiteFixture.Root, "src", row(8))
-        Assert.Equal(withPicture, File.Exists(saved))
         If withPicture Then
+            Assert.Matches("^Pictures/[0-9a-f-]{36}\.jpg$", row(8))
+            Dim saved = Path.Combine(SiteFixture.Root, "src", row(8))
             Assert.Equal(picture, File.ReadAllBytes(saved))
             File.Delete(saved)
+        Else
+            Assert.Null(row(8))
         End If
     End Sub
 
